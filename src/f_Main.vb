@@ -893,7 +893,9 @@ Public Class f_Main
     ''' step from i_maxResults.
     ''' </summary>
     Private Sub sub_PerformStep()
-        If Me.pb_Progress.InvokeRequired Then
+        ' The form is asked, not the bar: the bar is hidden until its first step and has no handle
+        ' yet, and Mono would then create it on the worker thread.
+        If Me.InvokeRequired Then
             Dim d As New del_PerformStepCallback(AddressOf sub_PerformStep)
             Me.Invoke(d, New Object() {})
         Else
