@@ -116,12 +116,15 @@ Public Class f_Main
     Private Sub btn_AbortScan_Click(sender As Object, e As EventArgs) Handles btn_AbortScan.Click
         If thr_GetLDAPUsers IsNot Nothing Then
             sub_ClearProgressBar()
-            dt_Final.Clear()
             thr_GetLDAPUsers.Abort()
+            dt_Final.Clear()
         End If
     End Sub
 
     Private Sub btn_Retrieve_Users_Click(sender As Object, e As EventArgs) Handles btn_Retrieve_Users.Click
+        ' A click while a scan runs is ignored: the workers would share the searcher, the table and
+        ' this field.
+        If thr_GetLDAPUsers IsNot Nothing AndAlso thr_GetLDAPUsers.IsAlive Then Exit Sub
         'create new thread
         thr_GetLDAPUsers = New System.Threading.Thread(AddressOf sub_RetrieveData)
         thr_GetLDAPUsers.Start()
@@ -164,9 +167,9 @@ Public Class f_Main
                 ds_Searcher.PropertiesToLoad.Add("mail")
                 ds_Searcher.PropertiesToLoad.Add("whenCreated")
                 ds_Searcher.PropertiesToLoad.Add("lastLogon")
-                ' No PageSize is set, so each FindAll returns at most the server's size limit.
-                ' Splitting by first character keeps each result set smaller than one search over
-                ' all users.
+                ' A PageSize makes FindAll page past the server's size limit. Splitting by first
+                ' character keeps each result set smaller than one search over all users.
+                ds_Searcher.PageSize = 1000
                 src_Results = ds_Searcher.FindAll()
 
                 Dim filterName As String = ""
@@ -180,7 +183,7 @@ Public Class f_Main
                 For Each oResult As SearchResult In src_Results
                     Dim drUser As DataRow = dt_Final.NewRow
                     'userAccountControl = 512 or 544 or
-                    s_userAccountControlCode = s_AD_Field_StringData(oResult, "userAccountControl").Replace("'", "''").Replace("""", "")
+                    s_userAccountControlCode = s_AD_Field_StringData(oResult, "userAccountControl").Replace("""", "")
                     s_ActiveDeviceOrUser = ""
                     ' Status depends on an exact code match. Codes not listed, and a missing or
                     ' non-numeric value, give "IN-ACTIVE".
@@ -193,11 +196,11 @@ Public Class f_Main
                     drUser("Status") = s_ActiveDeviceOrUser
 
                     ' The fallback order is sAMAccountName, then userPrincipalName, then "n/a".
-                    s_sAMAccountName = s_AD_Field_StringData(oResult, "sAMAccountName").Replace("'", "''").Replace("""", "")
+                    s_sAMAccountName = s_AD_Field_StringData(oResult, "sAMAccountName").Replace("""", "")
 
                     'mayne that was a negative, see if we can find a userPrincipalName if the previous check (sAMAccountName) returned a blank value
                     If s_sAMAccountName.Length = 0 Then
-                        s_sAMAccountName = s_AD_Field_StringData(oResult, "userPrincipalName").Replace("'", "''").Replace("""", "")
+                        s_sAMAccountName = s_AD_Field_StringData(oResult, "userPrincipalName").Replace("""", "")
                         If s_sAMAccountName.Length = 0 Then
                             'if still nothing, then it's a footstabber account. moving on
                             s_sAMAccountName = "n/a"
@@ -207,15 +210,15 @@ Public Class f_Main
 
                     drUser("UserName") = s_sAMAccountName
 
-                    Dim s_whenCreated As String = s_AD_Field_StringData(oResult, "whenCreated").Replace("'", "''").Replace("""", "").Trim
+                    Dim s_whenCreated As String = s_AD_Field_StringData(oResult, "whenCreated").Replace("""", "").Trim
                     ' lastLogon is kept per domain controller and not replicated, so this is the
                     ' value held by the controller that answered.
-                    Dim s_lastLogon As String = s_AD_Field_StringData(oResult, "lastLogon").Replace("'", "''").Replace("""", "").Trim
+                    Dim s_lastLogon As String = s_AD_Field_StringData(oResult, "lastLogon").Replace("""", "").Trim
 
                     drUser("Creation Date") = s_GetDateFromInt8(s_whenCreated)
                     drUser("Last Login") = s_GetDateFromInt8(s_lastLogon)
 
-                    s_name = s_AD_Field_StringData(oResult, "name").Replace("'", "''").Replace("""", "").Trim
+                    s_name = s_AD_Field_StringData(oResult, "name").Replace("""", "").Trim
                     s_firstname = ""
                     s_lastname = ""
 
@@ -232,11 +235,11 @@ Public Class f_Main
                     drUser("User FirstName") = s_firstname
 
                     ' When mail is empty, userPrincipalName is used as the email.
-                    s_email = s_AD_Field_StringData(oResult, "mail").Replace("'", "''").Replace("""", "")
+                    s_email = s_AD_Field_StringData(oResult, "mail").Replace("""", "")
                     If s_email.Length = 0 Then
                         'if it was not present in the result yet had a record returned, it's likely AD account name was used instead
                         'here, we can use the userPrincipalname in LDAP which ALWAYS is in email form
-                        s_email = s_AD_Field_StringData(oResult, "userPrincipalName").Replace("'", "''").Replace("""", "")
+                        s_email = s_AD_Field_StringData(oResult, "userPrincipalName").Replace("""", "")
                     End If
                     drUser("Email") = s_email
 
@@ -247,6 +250,7 @@ Public Class f_Main
                     ' in 0 fall to Case Else.
                     sub_ProgressCountsTextProcessing(dt_Final.Rows.Count.ToString.Substring(dt_Final.Rows.Count.ToString.Length - 1, 1))
                 Next
+                src_Results.Dispose()
 
                 s_userAccountControlCode = Nothing
                 s_name = Nothing
@@ -911,15 +915,14 @@ Public Class f_Main
     ''' <remarks></remarks>
     Delegate Sub del_ClearProgressBarCallback()
     ''' <summary>
-    ''' This increments by 1 minus the row count, e.g. 250 rows gives Increment(-249). ProgressBar
-    ''' clamps Value at Minimum.
+    ''' Sets the bar back to its Minimum.
     ''' </summary>
     Private Sub sub_ClearProgressBar()
         If Me.pb_Progress.InvokeRequired Then
             Dim d As New del_ClearProgressBarCallback(AddressOf sub_ClearProgressBar)
             Me.Invoke(d, New Object() {})
         Else
-            pb_Progress.Increment(0 - dt_Final.Rows.Count + 1)
+            pb_Progress.Value = pb_Progress.Minimum
         End If
     End Sub
 

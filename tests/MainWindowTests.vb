@@ -19,20 +19,25 @@ Public Class MainWindowTests
         Return form.Controls.Find(name, True)(0)
     End Function
 
-    ''' <summary>Clicks Retrieve Users (and Abort Scan at once when asked), then pumps messages until the worker ends.</summary>
-    Private Sub Scan(username As String, password As String, Optional abort As Boolean = False)
+    ''' <summary>Clicks Retrieve Users (twice, or Abort Scan at once, when asked), then pumps messages until the workers end.</summary>
+    Private Sub Scan(username As String, password As String, Optional abort As Boolean = False, Optional twice As Boolean = False)
         Find("tb_Domain").Text = Domain
         Find("tb_LDAP_Username").Text = username
         Find("tb_LDAP_Password").Text = password
         DirectCast(Find("btn_Retrieve_Users"), Button).PerformClick()
+        Dim first = Worker()
+        If twice Then DirectCast(Find("btn_Retrieve_Users"), Button).PerformClick()
         If abort Then DirectCast(Find("btn_AbortScan"), Button).PerformClick()
-        Dim worker = DirectCast(GetType(f_Main).GetField("thr_GetLDAPUsers", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), Threading.Thread)
         Dim deadline = Date.Now.AddSeconds(30)
-        While worker.IsAlive AndAlso Date.Now < deadline
+        While (first.IsAlive OrElse Worker().IsAlive) AndAlso Date.Now < deadline
             Application.DoEvents()
         End While
-        Assert.False(worker.IsAlive, "the scan did not end")
+        Assert.False(first.IsAlive OrElse Worker().IsAlive, "the scan did not end")
     End Sub
+
+    Private Function Worker() As Threading.Thread
+        Return DirectCast(GetType(f_Main).GetField("thr_GetLDAPUsers", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), Threading.Thread)
+    End Function
 
     <Fact>
     Public Sub Start_ReadsTheDomainFromRootDSE()
@@ -42,9 +47,10 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub RetrieveUsers_PrintsOneLineAUser_OrTheHelpTextOnAFailedBind()
-        ' The second scan reuses the window and its progress bar, as a user does.
+        ' The second scan reuses the window and its progress bar, as a user does, and a second click
+        ' while it runs starts no other scan.
         Scan("cn=admin,dc=corp,dc=example", "secret")
-        Scan("cn=admin,dc=corp,dc=example", "secret")
+        Scan("cn=admin,dc=corp,dc=example", "secret", twice:=True)
         Assert.Equal(String.Join(vbCrLf,
             "Status" & vbTab & "UserName" & vbTab & "Creation Date" & vbTab & "Last Login" & vbTab & "User LastName" & vbTab & "User FirstName" & vbTab & "Email",
             "ACTIVE" & vbTab & "asmith" & vbTab & "2024-01-15 10:30" & vbTab & "2024-01-17 21:20" & vbTab & "Smith" & vbTab & "Alice" & vbTab & "alice.smith@corp.example",
