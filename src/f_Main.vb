@@ -296,14 +296,14 @@ Public Class f_Main
         Dim s_rowString As String = ""
         For intRow_i As Integer = 0 To dt_Final.Rows.Count - 1
             Dim dr = dt_Final.Rows(intRow_i)
-            For intRow_j As Integer = 0 To dt_Final.Columns.Count - 1
-                Dim dc = dt_Final.Columns(intRow_j)
+            For intColumn_j As Integer = 0 To dt_Final.Columns.Count - 1
+                Dim dc = dt_Final.Columns(intColumn_j)
                 ' The first column starts a new string, dropping the previous row, and the last
                 ' column ends it with a newline, e.g. "ACTIVE<tab>user<tab>...<tab>mail" plus
                 ' CRLF.
-                If intRow_j = 0 Then
+                If intColumn_j = 0 Then
                     s_outputStringToPrint = dr(dc.ColumnName) & vbTab
-                ElseIf intRow_j < dt_Final.Columns.Count - 1 Then
+                ElseIf intColumn_j < dt_Final.Columns.Count - 1 Then
                     s_outputStringToPrint = s_outputStringToPrint & dr(dc.ColumnName) & vbTab
                 Else
                     s_outputStringToPrint = s_outputStringToPrint & dr(dc.ColumnName) & vbNewLine
@@ -318,16 +318,16 @@ Public Class f_Main
         Dim s_userMessage As String = "COLUMNS PROVIDED ARE: "
 
         'FINAL step, generate the header row
-        For intRow_j As Integer = 0 To dt_Final.Columns.Count - 1
-            Dim dr = dt_Final.Columns(intRow_j)
-            s_userMessage += dr.ColumnName + ", "
+        For intColumn_j As Integer = 0 To dt_Final.Columns.Count - 1
+            Dim dc = dt_Final.Columns(intColumn_j)
+            s_userMessage += dc.ColumnName + ", "
 
-            If intRow_j = 0 Then
-                s_outputStringToPrint = dr.ColumnName + vbTab
-            ElseIf intRow_j < dt_Final.Columns.Count - 1 Then
-                s_outputStringToPrint = s_outputStringToPrint + dr.ColumnName + vbTab
+            If intColumn_j = 0 Then
+                s_outputStringToPrint = dc.ColumnName + vbTab
+            ElseIf intColumn_j < dt_Final.Columns.Count - 1 Then
+                s_outputStringToPrint = s_outputStringToPrint + dc.ColumnName + vbTab
             Else
-                s_outputStringToPrint = s_outputStringToPrint + dr.ColumnName + vbNewLine
+                s_outputStringToPrint = s_outputStringToPrint + dc.ColumnName + vbNewLine
             End If
         Next
         ' This drops the trailing ", " to give "Status, UserName, ..., Email".
