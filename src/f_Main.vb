@@ -172,7 +172,6 @@ Public Class f_Main
                 ds_Searcher.PageSize = 1000
                 src_Results = ds_Searcher.FindAll()
 
-                Dim filterName As String = ""
                 Dim s_ActiveDeviceOrUser As String
                 Dim s_sAMAccountName As String
                 Dim s_name As String
@@ -779,8 +778,7 @@ Public Class f_Main
         Else
 
             Try
-                Dim i As Long = CLng(o)
-                dt = DateTime.FromFileTime(i)
+                dt = DateTime.FromFileTime(CLng(o))
             Catch exi8 As Exception
                 Try
                     'should return from time, failing last time
